@@ -5,7 +5,6 @@
  * section and key names match without regard to case. A process handle is the process id,
  * and its memory is read and written through /proc/<pid>/mem.
  */
-#include <ctype.h>
 #include <errno.h>
 #include <fcntl.h>
 #include <stdint.h>

@@ -60,11 +60,10 @@ Public Class Form1Tests
         Return game
     End Function
 
-    Private Function ShowForm() As Form1
+    Private Sub ShowForm()
         Form = New Form1()
         Form.Show()
-        Return Form
-    End Function
+    End Sub
 
     Private Function Find(Of T As Control)(ByVal Name As String) As T
         Return CType(Form.Controls.Find(Name, True)(0), T)
