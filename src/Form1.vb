@@ -42,9 +42,10 @@ Public Class Form1
     Private curcity As String = ""
     ''' <summary>
     ''' System.Timers.Timer with a 1 ms interval; Elapsed runs on a thread-pool thread, so the
-    ''' handler reads only the flag fields and lists, not the controls.
+    ''' handler reads only the flag fields and lists, not the controls. It fires once, and each tick
+    ''' starts it again until the game has exited, so ticks never overlap.
     ''' </summary>
-    Private WithEvents Timer2 As New Timers.Timer(1)
+    Private WithEvents Timer2 As New Timers.Timer(1) With {.AutoReset = False}
 
     Private MM2 As Process
 
@@ -265,6 +266,7 @@ Public Class Form1
         If MM2.HasExited Then
             Application.Exit()
         Else
+            Try
             If KPH Then
                 ' Each step below reads a pointer and adds an offset, so every read depends on the
                 ' value found by the one before it.
@@ -377,6 +379,10 @@ exit_loop:
 
             If CheatChat Then
             End If
+            Finally
+                ' A tick that failed on a read still starts the next one.
+                Timer2.Start()
+            End Try
 
         End If
 
