@@ -10,6 +10,7 @@ Public Class Form1Tests
     Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "mm2hack-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Started As New List(Of Process)
     Private Form As Form1
+    Private Ticked As Boolean
 
     ''' <summary>
     ''' Settings, one city in every list, and that city's water zones: the player at game x 40, y 50
@@ -35,14 +36,20 @@ Public Class Form1Tests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Form IsNot Nothing Then Form.Dispose()
         ' A game that the launcher started ends first, while the launcher can still reap it.
         For Each p As Process In Process.GetProcessesByName("Midtown2").Concat(Started)
             If Not p.HasExited Then p.Kill()
             p.WaitForExit()
         Next
-        ' A game that is ended but not yet reaped would still be found by name in the next test.
+        ' A tick started Timer2, whose last tick ends the launcher once the game is gone; that must
+        ' happen before the next test's form opens.
         Dim watch As Stopwatch = Stopwatch.StartNew()
+        Do While Ticked AndAlso Not Form.IsDisposed AndAlso watch.Elapsed.TotalSeconds < 10
+            Threading.Thread.Sleep(20)
+        Loop
+        If Form IsNot Nothing Then Form.Dispose()
+        ' A game that is ended but not yet reaped would still be found by name in the next test.
+        watch.Restart()
         Do While Process.GetProcessesByName("Midtown2").Length > 0 AndAlso watch.Elapsed.TotalSeconds < 10
             Threading.Thread.Sleep(20)
         Loop
@@ -80,6 +87,7 @@ Public Class Form1Tests
     End Sub
 
     Private Sub Tick()
+        Ticked = True
         GetType(Form1).GetMethod("Timer2_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, New Object() {Nothing, EventArgs.Empty})
     End Sub
 
