@@ -76,8 +76,8 @@ Public Class Form1
     ''' missing adds nothing.
     ''' </summary>
     Public Sub ReadCityList(ByVal Section As String, ByVal ValName As String, ByVal CityList As List(Of String), ByVal ValList As List(Of String))
-        Dim a As Integer = GetPrivateProfileInt(Section, "Number", 0, Environment.CurrentDirectory & "\MM2Hack.ini")
-        For i As Integer = 1 To a
+        Dim cities_amount As Integer = GetPrivateProfileInt(Section, "Number", 0, Environment.CurrentDirectory & "\MM2Hack.ini")
+        For i As Integer = 1 To cities_amount
             Dim sb As New StringBuilder(256)
             Dim ret As Integer = GetPrivateProfileString(Section, ValName & i.ToString, "", sb, sb.Capacity, Environment.CurrentDirectory & "\MM2Hack.ini")
 
