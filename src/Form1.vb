@@ -156,8 +156,7 @@ Public Class Form1
     Public Function ReadINIString(ByVal Section As String, ByVal ValName As String, ByVal FileName As String) As String
         Dim sb As New StringBuilder(256)
         Dim ret As Integer = GetPrivateProfileString(Section, ValName, "", sb, sb.Capacity, Environment.CurrentDirectory & "\" & FileName)
-        Dim rets As String = Strings.Left(sb.ToString, ret)
-        Return rets
+        Return Strings.Left(sb.ToString, ret)
     End Function
 
     ''' <summary>
