@@ -1,5 +1,5 @@
 ''' <summary>
-''' One test for each job of MM2HACK, then the faults its INI rules rest on. Each test runs in a new
+''' Tests of what MM2HACK does, then of the faults its INI rules rest on. Each test runs in a new
 ''' working folder holding the INI files and a copy of the Midtown2.exe stand-in, which is started
 ''' where a test needs the game and ended after it.
 ''' </summary>
